@@ -172,6 +172,64 @@ Public Class Tastatur
 
     End Sub
 
+    Private Sub Tastatur_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
+        'Farbe je Ton der Oktave, ab C: 1=weiss, 0=schwarz
+        Const Tasten_Muster As String = "101011010101"
+        Dim i As Integer
+        Dim Farbe As Integer
+        Dim Weisse As Integer = 0
+        Dim Schwarz_Höhe As Integer = Me.Height * 2 / 3
+
+        For i = Tast_Min To Tast_Max
+            Weisse += Val(Mid(Tasten_Muster, i Mod 12 + 1, 1))
+        Next
+        Dim Breite As Single = Me.Width / Weisse
+        Weisse = 0
+        'Weisse Taste: der Teil unter den schwarzen, schwarze Taste: mittig auf der Grenze
+        For i = 0 To 250
+            Tasten(i).Bereich = Rectangle.Empty
+            If i >= Tast_Min And i <= Tast_Max Then
+                Tasten(i).Farbe = Val(Mid(Tasten_Muster, i Mod 12 + 1, 1))
+                Tasten(i).Oktave = i \ 12 - 1
+                Tasten(i).TonNr = i Mod 12
+                Tasten(i).MIDINR = i
+                If Tasten(i).Farbe = 1 Then
+                    Tasten(i).Bereich = New Rectangle(Weisse * Breite, Schwarz_Höhe, Breite, Me.Height - Schwarz_Höhe)
+                    Weisse += 1
+                Else
+                    Tasten(i).Bereich = New Rectangle(Weisse * Breite - Breite / 3, 0, Breite * 2 / 3, Schwarz_Höhe)
+                End If
+            End If
+        Next
+
+        e.Graphics.Clear(Me.BackColor)
+        For Farbe = 1 To 0 Step -1
+            For i = Tast_Min To Tast_Max
+                If Tasten(i).Farbe = Farbe Then
+                    Dim Bereich As Rectangle = Tasten(i).Bereich
+                    If Farbe = 1 Then Bereich = New Rectangle(Bereich.X, 0, Bereich.Width, Me.Height - 1)
+                    Dim Malfarbe As Color = IIf(Farbe = 1, Color.White, Color.Black)
+                    Select Case Tasten(i).MalFarbe
+                        Case 1 : Malfarbe = Color.Green
+                        Case 2 : Malfarbe = Color.Red
+                        Case 3 : Malfarbe = Color.LightSkyBlue
+                    End Select
+                    Using Pinsel As New SolidBrush(Malfarbe)
+                        e.Graphics.FillRectangle(Pinsel, Bereich)
+                    End Using
+                    e.Graphics.DrawRectangle(Pens.DimGray, Bereich)
+                    If Tasten(i).TonListe Then
+                        e.Graphics.FillEllipse(Brushes.Orange, Bereich.X + (Bereich.Width - Breite / 2) / 2, Bereich.Bottom - Breite, Breite / 2, Breite / 2)
+                    End If
+                End If
+            Next
+        Next
+
+        Using Schrift As New Font(Me.Font.FontFamily, 28, FontStyle.Bold), Pinsel As New SolidBrush(Text_Farbe)
+            e.Graphics.DrawString(Text_Inhalt, Schrift, Pinsel, (Me.Width - e.Graphics.MeasureString(Text_Inhalt, Schrift).Width) / 2, Text_Y)
+        End Using
+    End Sub
+
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Text_Y += 4
         ' Starting at -55 and moving 4 per tick, a height of 110 stops the timer after about 42
