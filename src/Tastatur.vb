@@ -178,27 +178,26 @@ Public Class Tastatur
         Dim i As Integer
         Dim Farbe As Integer
         Dim Weisse As Integer = 0
+        Dim Links As Integer = 0
         Dim Schwarz_Höhe As Integer = Me.Height * 2 / 3
 
         For i = Tast_Min To Tast_Max
-            Weisse += Val(Mid(Tasten_Muster, i Mod 12 + 1, 1))
+            Tasten(i).Farbe = Val(Mid(Tasten_Muster, i Mod 12 + 1, 1))
+            Tasten(i).Oktave = i \ 12 - 1
+            Tasten(i).TonNr = i Mod 12
+            Tasten(i).MIDINR = i
+            Weisse += Tasten(i).Farbe
         Next
         Dim Breite As Single = Me.Width / Weisse
-        Weisse = 0
         'Weisse Taste: der Teil unter den schwarzen, schwarze Taste: mittig auf der Grenze
         For i = 0 To 250
             Tasten(i).Bereich = Rectangle.Empty
-            If i >= Tast_Min And i <= Tast_Max Then
-                Tasten(i).Farbe = Val(Mid(Tasten_Muster, i Mod 12 + 1, 1))
-                Tasten(i).Oktave = i \ 12 - 1
-                Tasten(i).TonNr = i Mod 12
-                Tasten(i).MIDINR = i
-                If Tasten(i).Farbe = 1 Then
-                    Tasten(i).Bereich = New Rectangle(Weisse * Breite, Schwarz_Höhe, Breite, Me.Height - Schwarz_Höhe)
-                    Weisse += 1
-                Else
-                    Tasten(i).Bereich = New Rectangle(Weisse * Breite - Breite / 3, 0, Breite * 2 / 3, Schwarz_Höhe)
-                End If
+            If i < Tast_Min Or i > Tast_Max Then Continue For
+            If Tasten(i).Farbe = 1 Then
+                Tasten(i).Bereich = New Rectangle(Links * Breite, Schwarz_Höhe, Breite, Me.Height - Schwarz_Höhe)
+                Links += 1
+            Else
+                Tasten(i).Bereich = New Rectangle(Links * Breite - Breite / 3, 0, Breite * 2 / 3, Schwarz_Höhe)
             End If
         Next
 

@@ -40,13 +40,10 @@ Public Class Tests
     End Sub
 
     <Fact> Sub Ton_Name_deutsch_und_englisch()
-        Dim i As Integer
-        For Each Sprache_Namen As String In New String() {"A0 B4 H4 C5 C8 C4 A4", "A0 A#4 B4 C5 C8 C4 A4"}
-            For i = 0 To 6
-                Assert.Equal(Split(Sprache_Namen)(i), F.Get_Ton_Name(New Integer() {21, 70, 71, 72, 108, 60, 69}(i)))
-            Next
-            T.Sprache = 1
-        Next
+        Dim Midi() As Integer = {21, 60, 69, 70, 71, 72, 108}
+        Assert.Equal("A0 C4 A4 B4 H4 C5 C8", Join(Midi.Select(AddressOf F.Get_Ton_Name).ToArray()))
+        T.Sprache = 1
+        Assert.Equal("A0 C4 A4 A#4 B4 C5 C8", Join(Midi.Select(AddressOf F.Get_Ton_Name).ToArray()))
     End Sub
 
     <Fact> Sub Taste_unter_dem_Zeiger_wird_benannt_und_hervorgehoben()
