@@ -108,7 +108,7 @@ Public Class Tastatur
         Hoover_Taste = 0
         frm_main.lbl_ausgewählter_ton.Text = ""
         ' Same restore rule as in MouseMove, then the hover index goes back to 0.
-        If Tasten(Hv_MidiNr).MalFarbe = 0 Or Tasten(Hv_MidiNr).MalFarbe = 3 Then
+        If Tasten(Hv_MidiNr).MalFarbe = 3 Then
             Tasten(Hv_MidiNr).MalFarbe = Hv_AlteFarbe
         End If
         Hv_MidiNr = Hoover_Taste
@@ -151,9 +151,9 @@ Public Class Tastatur
         If Hoover_Taste > 0 Then
             frm_main.lbl_ausgewählter_ton.Text = frm_main.Get_Ton_Name(Hoover_Taste)
             If Hoover_Taste <> Hv_MidiNr Then
-                ' Colour 3 marks the hover; only 0 or 3 is restored, so a colour assigned while
+                ' Colour 3 marks the hover; only 3 is restored, so a colour assigned or reset while
                 ' hovering is kept.
-                If Tasten(Hv_MidiNr).MalFarbe = 0 Or Tasten(Hv_MidiNr).MalFarbe = 3 Then
+                If Tasten(Hv_MidiNr).MalFarbe = 3 Then
                     Tasten(Hv_MidiNr).MalFarbe = Hv_AlteFarbe
                 End If
 

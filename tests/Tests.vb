@@ -84,6 +84,11 @@ Public Class Tests
         Assert.Equal(Color.White.ToArgb(), Pixel(B / 2, T.Height * 3 / 4))
         Assert.Equal(Color.Black.ToArgb(), Pixel(B, T.Height / 3))
         Assert.Equal(Color.White.ToArgb(), Pixel(B / 2, T.Height - B * 3 / 4))
+        T.Farbe_Zuweisen(21, 1)
+        Maus("Move", B / 2, T.Height - 5)
+        T.Alle_Farben_Zurücksetzen()
+        Maus("Leave", 0, 0)
+        Assert.Equal(Color.White.ToArgb(), Pixel(B / 2, T.Height * 3 / 4))
     End Sub
 
     <Fact> Sub Tastenbereich_füllt_die_ganze_Breite()
